@@ -6,7 +6,7 @@ Imports System.Configuration.Install
 ''' won't match the running service. With Username and Password left as Nothing, installing prompts
 ''' for an account.
 ''' </summary>
-Public Class ProjectInstaller
+<RunInstaller(True)> Public Class ProjectInstaller
     Inherits System.Configuration.Install.Installer
 
     Public Sub New()
