@@ -26,8 +26,8 @@ Public Class ServiceOneTests
     Public Sub StartAndStopWriteTheirEntries()
         Dim logFolder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         Dim lockFile = Path.Combine(logFolder, "ServiceOne.lock")
-        Dim entries = Function() If(Directory.Exists(Path.Combine(logFolder, "ServiceOneLog")),
-                                    Directory.GetFiles(Path.Combine(logFolder, "ServiceOneLog")).Length, 0)
+        Dim logDir = Path.Combine(logFolder, "ServiceOneLog")
+        Dim entries = Function() If(Directory.Exists(logDir), Directory.GetFiles(logDir).Length, 0)
         For i = 1 To 2
             Dim before = entries()
             Run("mono-service", "-l:" & lockFile & " ServiceOne.exe", logFolder)
