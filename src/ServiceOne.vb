@@ -12,6 +12,11 @@ Public Class ServiceOne
         InitializeComponent()
 
         ' Ensure "event source" exists for this service
+        If System.Diagnostics.EventLog.SourceExists("ServiceOne") AndAlso _
+           System.Diagnostics.EventLog.LogNameFromSourceName("ServiceOne", ".") <> "ServiceOneLog" Then
+            ' The service's installer registers it in the Application log; move it.
+            System.Diagnostics.EventLog.DeleteEventSource("ServiceOne")
+        End If
         If Not System.Diagnostics.EventLog.SourceExists( _
                "ServiceOne") Then
             ' Creating a source needs administrator rights, so the first run must be elevated.
@@ -23,8 +28,7 @@ Public Class ServiceOne
         ' Set the source name for writing log entries.(OnStart/OnStop functions)
         EventLog1.Source = "ServiceOne"
 
-        ' Must name the log the source is registered under. If "ServiceOne" already belongs to
-        ' another log, writing entries fails.
+        ' Must name the log the source is registered under, which is made sure above.
         EventLog1.Log = "ServiceOneLog"
     End Sub
 

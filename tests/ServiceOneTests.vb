@@ -27,16 +27,19 @@ Public Class ServiceOneTests
         Dim logFolder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         Dim lockFile = Path.Combine(logFolder, "ServiceOne.lock")
         Dim logDir = Path.Combine(logFolder, "ServiceOneLog")
-        Dim entries = Function() If(Directory.Exists(logDir), Directory.GetFiles(logDir).Length, 0)
+        Dim entries = Function() If(Directory.Exists(logDir), Directory.GetFiles(logDir, "*.log").Length, 0)
+        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & logFolder)
         For i = 1 To 2
+            ' The second time, the source is in the Application log, where the installer registers it on Windows.
+            If i = 2 Then EventLog.DeleteEventSource("ServiceOne") : EventLog.CreateEventSource("ServiceOne", "Application")
             Dim before = entries()
             Run("mono-service", "-l:" & lockFile & " ServiceOne.exe", logFolder)
             WaitFor(Function() entries() = before + 1)
+            Threading.Thread.Sleep(1000) ' mono-service takes the stop signal only a moment after OnStart
             Run("kill", File.ReadAllText(lockFile).Trim())
             WaitFor(Function() Not File.Exists(lockFile))
         Next
 
-        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & logFolder)
         Dim log As New EventLog("ServiceOneLog")
         Assert.Equal({"ServiceOne is starting", "ServiceOne is stopping", "ServiceOne is starting", "ServiceOne is stopping"},
                      log.Entries.Cast(Of EventLogEntry).Select(Function(e) e.Message).ToArray())
