@@ -1,12 +1,11 @@
 Public Class ServiceOneTests
 
     ' Runs a program in the folder of the built ServiceOne.exe, waits for it and returns what it printed.
-    Private Shared Function Run(file As String, args As String, Optional logFolder As String = Nothing) As String
+    Private Shared Function Run(file As String, args As String) As String
         Dim info As New ProcessStartInfo(file, args)
         info.WorkingDirectory = Path.GetDirectoryName(GetType(ServiceOne).Assembly.Location)
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
-        If logFolder IsNot Nothing Then info.EnvironmentVariables("MONO_EVENTLOG_TYPE") = "local:" & logFolder
         Using p = Process.Start(info)
             Dim output = p.StandardOutput.ReadToEnd()
             p.WaitForExit()
@@ -33,7 +32,7 @@ Public Class ServiceOneTests
             ' The second time, the source is in the Application log, where the installer registers it on Windows.
             If i = 2 Then EventLog.DeleteEventSource("ServiceOne") : EventLog.CreateEventSource("ServiceOne", "Application")
             Dim before = entries()
-            Run("mono-service", "-l:" & lockFile & " ServiceOne.exe", logFolder)
+            Run("mono-service", "-l:" & lockFile & " ServiceOne.exe")
             WaitFor(Function() entries() = before + 1)
             Threading.Thread.Sleep(1000) ' mono-service takes the stop signal only a moment after OnStart
             Run("kill", File.ReadAllText(lockFile).Trim())
